@@ -226,6 +226,7 @@ Partial Class Form1
         Me.ListBox2.Location = New System.Drawing.Point(2, 6)
         Me.ListBox2.Name = "ListBox2"
         Me.ListBox2.SelectionMode = System.Windows.Forms.SelectionMode.MultiExtended
+        Me.ListBox2.Sorted = True
         Me.ListBox2.Size = New System.Drawing.Size(688, 355)
         Me.ListBox2.TabIndex = 0
         Me.ToolTip1.SetToolTip(Me.ListBox2, "双击播放当前选中")

@@ -8,15 +8,12 @@ Public Class Form1
     Dim MergName As String
     Dim TmpPath As String
     Dim MuteAudio As String
-    Private Declare Function MakeSureDirectoryPathExists Lib "imagehlp.dll " (ByVal DirPath As String) As Long
-    Private Declare Function PathFileExists Lib "shlwapi" Alias "PathFileExistsA" (ByVal pszPath As String) As Long
-    Private Declare Function ShellExecute Lib "shell32.dll" Alias "ShellExecuteA" (ByVal hwnd As Long, ByVal lpOperation As String, ByVal lpFile As String, ByVal lpParameters As String, ByVal lpDirectory As String, ByVal nShowCmd As Long) As Long
     Declare Function MoveFile Lib "kernel32" Alias "MoveFileA" (ByVal lpExistingFileName As String, ByVal lpNewFileName As String) As Long
     Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         VLD = (Command() = "1") Or Command() = "True"
         AppPath = Application.ExecutablePath
         Dim N As Long, Keys As String, KeyDate1 As Object, KeyDate2 As Object, SLK As Object, MuteLen As Double
-        N = InStrRev(AppPath, "\", -1, vbBinaryCompare)
+        N = InStrRev(AppPath, IO.Path.DirectorySeparatorChar, -1, vbBinaryCompare)
         AppPath = Microsoft.VisualBasic.Left(AppPath, N)
         CmbType.SelectedIndex = 0
 
@@ -174,7 +171,7 @@ Public Class Form1
 
 
                 I = 0
-                N = InStrRev(ListBox1.Items(M), "\", -1, vbBinaryCompare)
+                N = InStrRev(ListBox1.Items(M), IO.Path.DirectorySeparatorChar, -1, vbBinaryCompare)
                 Path = Mid(ListBox1.Items(M), N + 1)
                 N = InStrRev(Path, ".", -1, vbBinaryCompare)
                 Path = Microsoft.VisualBasic.Left(Path, N - 1)
@@ -231,7 +228,7 @@ Public Class Form1
                 MergList = ""
                 multimediaExtractor1.LoadDocumentFromFile(ListBox1.Items(M))
                 I = 0
-                N = InStrRev(ListBox1.Items(M), "\", -1, vbBinaryCompare)
+                N = InStrRev(ListBox1.Items(M), IO.Path.DirectorySeparatorChar, -1, vbBinaryCompare)
                 Path = Mid(ListBox1.Items(M), N + 1)
                 N = InStrRev(Path, ".", -1, vbBinaryCompare)
                 Path = Microsoft.VisualBasic.Left(Path, N - 1)
@@ -426,7 +423,7 @@ ErrorExit:
     Private Sub ListBox1_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ListBox1.DoubleClick
         If OptMerge.Enabled Then
             Dim files As String, Path As String, N As Long
-            N = InStrRev(ListBox1.Items.Item(ListBox1.SelectedIndex), "\", -1, vbBinaryCompare)
+            N = InStrRev(ListBox1.Items.Item(ListBox1.SelectedIndex), IO.Path.DirectorySeparatorChar, -1, vbBinaryCompare)
             Path = Mid(ListBox1.Items.Item(ListBox1.SelectedIndex), N + 1)
             N = InStrRev(Path, ".", -1, vbBinaryCompare)
             Path = Microsoft.VisualBasic.Left(Path, N - 1)
