@@ -26,6 +26,7 @@ Module Ui
         Application.DoEvents()
         GetType(PdfAudioExtractor.Form1).GetField("AppPath", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(Form, AppDomain.CurrentDomain.BaseDirectory)
         IO.File.Copy(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "CutMedia.dll"), IO.Path.Combine(Environ("temp"), "CutMedia.exe"), True)
+        Clock.Stop() ' a timer ticks on the thread that starts it: xunit may run each class on another
         Clock.Start()
         Return Form
     End Function
