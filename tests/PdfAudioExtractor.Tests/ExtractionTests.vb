@@ -38,57 +38,67 @@ Public Class ExtractionTests
 
     <Fact>
     Public Sub ExtractImagesInPageOrder()
-        Dim Pdf = ImagesPdf(NewFolder())
-        Dim Pieces = ExtractFrom(Pdf, Function(F) F.OptPics)
-        Assert.Equal({"000000.png", "000001.png", "000002.png"}, Directory.GetFiles(Pieces).Select(AddressOf Path.GetFileName).OrderBy(Function(N) N))
-        For Each Size In {(0, New Size(30, 20)), (1, New Size(16, 8)), (2, New Size(12, 24))}
-            Using Picture = Image.FromFile(Path.Combine(Pieces, Format(Size.Item1, "000000") & ".png"))
-                Assert.Equal(Size.Item2, Picture.Size)
-                Assert.Equal(Imaging.ImageFormat.Png, Picture.RawFormat)
-            End Using
-        Next
+        OnWindowThread(Sub()
+            Dim Pdf = ImagesPdf(NewFolder())
+            Dim Pieces = ExtractFrom(Pdf, Function(F) F.OptPics)
+            Assert.Equal({"000000.png", "000001.png", "000002.png"}, Directory.GetFiles(Pieces).Select(AddressOf Path.GetFileName).OrderBy(Function(N) N))
+            For Each Size In {(0, New Size(30, 20)), (1, New Size(16, 8)), (2, New Size(12, 24))}
+                Using Picture = Image.FromFile(Path.Combine(Pieces, Format(Size.Item1, "000000") & ".png"))
+                    Assert.Equal(Size.Item2, Picture.Size)
+                    Assert.Equal(Imaging.ImageFormat.Png, Picture.RawFormat)
+                End Using
+            Next
 
-        Pieces = ExtractFrom(Pdf, Function(F) F.OptPics, 1)
-        Using Picture = Image.FromFile(Path.Combine(Pieces, "000002.jpg"))
-            Assert.Equal(Imaging.ImageFormat.Jpeg, Picture.RawFormat)
-        End Using
+            Pieces = ExtractFrom(Pdf, Function(F) F.OptPics, 1)
+            Using Picture = Image.FromFile(Path.Combine(Pieces, "000002.jpg"))
+                Assert.Equal(Imaging.ImageFormat.Jpeg, Picture.RawFormat)
+            End Using
+        End Sub)
     End Sub
 
     <Fact>
     Public Sub ExtractAudioInOrder()
-        Dim Mp3 = {Clip(".mp3", 1), Clip(".mp3", 2)}, Mp4 = {Clip(".mp4", 1), Clip(".mp4", 2)}
-        Dim Pieces = ExtractFrom(MediaPdf(NewFolder(), Mp3, Mp4), Function(F) F.OptAudio)
-        Assert.Equal({"000000.mp3", "000001.wav", "000002.mp3"}, Directory.GetFiles(Pieces).Select(AddressOf Path.GetFileName).OrderBy(Function(N) N))
-        Assert.Equal(Mp3(0), File.ReadAllBytes(Path.Combine(Pieces, "000000.mp3")))
-        Assert.Equal(Mp3(1), File.ReadAllBytes(Path.Combine(Pieces, "000002.mp3")))
-        Assert.Equal(0.5, Duration(Path.Combine(Pieces, "000001.wav")), 2)
-        Assert.Equal({0, 0, 7, 0}, File.ReadAllBytes(Path.Combine(Pieces, "000001.wav")).Skip(44).Take(4).Select(Function(B) CInt(B)))
+        OnWindowThread(Sub()
+            Dim Mp3 = {Clip(".mp3", 1), Clip(".mp3", 2)}, Mp4 = {Clip(".mp4", 1), Clip(".mp4", 2)}
+            Dim Pieces = ExtractFrom(MediaPdf(NewFolder(), Mp3, Mp4), Function(F) F.OptAudio)
+            Assert.Equal({"000000.mp3", "000001.wav", "000002.mp3"}, Directory.GetFiles(Pieces).Select(AddressOf Path.GetFileName).OrderBy(Function(N) N))
+            Assert.Equal(Mp3(0), File.ReadAllBytes(Path.Combine(Pieces, "000000.mp3")))
+            Assert.Equal(Mp3(1), File.ReadAllBytes(Path.Combine(Pieces, "000002.mp3")))
+            Assert.Equal(0.5, Duration(Path.Combine(Pieces, "000001.wav")), 2)
+            Assert.Equal({0, 0, 7, 0}, File.ReadAllBytes(Path.Combine(Pieces, "000001.wav")).Skip(44).Take(4).Select(Function(B) CInt(B)))
+        End Sub)
     End Sub
 
     <Fact>
     Public Sub ExtractVideoInOrder()
-        Dim Mp3 = {Clip(".mp3", 1), Clip(".mp3", 2)}, Mp4 = {Clip(".mp4", 1), Clip(".mp4", 2)}
-        Dim Pieces = ExtractFrom(MediaPdf(NewFolder(), Mp3, Mp4), Function(F) F.OptVedio)
-        Assert.Equal({"000000.mp4", "000001.mp4"}, Directory.GetFiles(Pieces).Select(AddressOf Path.GetFileName).OrderBy(Function(N) N))
-        Assert.Equal(Mp4(0), File.ReadAllBytes(Path.Combine(Pieces, "000000.mp4")))
-        Assert.Equal(Mp4(1), File.ReadAllBytes(Path.Combine(Pieces, "000001.mp4")))
+        OnWindowThread(Sub()
+            Dim Mp3 = {Clip(".mp3", 1), Clip(".mp3", 2)}, Mp4 = {Clip(".mp4", 1), Clip(".mp4", 2)}
+            Dim Pieces = ExtractFrom(MediaPdf(NewFolder(), Mp3, Mp4), Function(F) F.OptVedio)
+            Assert.Equal({"000000.mp4", "000001.mp4"}, Directory.GetFiles(Pieces).Select(AddressOf Path.GetFileName).OrderBy(Function(N) N))
+            Assert.Equal(Mp4(0), File.ReadAllBytes(Path.Combine(Pieces, "000000.mp4")))
+            Assert.Equal(Mp4(1), File.ReadAllBytes(Path.Combine(Pieces, "000001.mp4")))
+        End Sub)
     End Sub
 
     <Fact>
     Public Sub NothingToExtractWritesNothing()
-        Dim Doc As New Pdf, Folder = NewFolder(), Pdf = Path.Combine(Folder, "plain.pdf")
-        Doc.AddPage({})
-        Doc.Save(Pdf)
-        For Each Pick In {Function(F As PdfAudioExtractor.Form1) F.OptPics, Function(F As PdfAudioExtractor.Form1) F.OptAudio}
-            Assert.False(Directory.Exists(ExtractFrom(Pdf, Pick)))
-        Next
+        OnWindowThread(Sub()
+            Dim Doc As New Pdf, Folder = NewFolder(), Pdf = Path.Combine(Folder, "plain.pdf")
+            Doc.AddPage({})
+            Doc.Save(Pdf)
+            For Each Pick In {Function(F As PdfAudioExtractor.Form1) F.OptPics, Function(F As PdfAudioExtractor.Form1) F.OptAudio}
+                Assert.False(Directory.Exists(ExtractFrom(Pdf, Pick)))
+            Next
+        End Sub)
     End Sub
 
     <Fact>
     Public Sub UnpaidStopsAtTheLimit()
-        Dim Doc As New Pdf, Pdf = Path.Combine(NewFolder(), "many.pdf")
-        Doc.AddPage(Enumerable.Range(0, 12).Select(Function(I) Doc.AddFlateRgb(4, 4)).ToArray())
-        Doc.Save(Pdf)
-        Assert.Equal(11, Directory.GetFiles(ExtractFrom(Pdf, Function(F) F.OptPics)).Length)
+        OnWindowThread(Sub()
+            Dim Doc As New Pdf, Pdf = Path.Combine(NewFolder(), "many.pdf")
+            Doc.AddPage(Enumerable.Range(0, 12).Select(Function(I) Doc.AddFlateRgb(4, 4)).ToArray())
+            Doc.Save(Pdf)
+            Assert.Equal(11, Directory.GetFiles(ExtractFrom(Pdf, Function(F) F.OptPics)).Length)
+        End Sub)
     End Sub
 End Class

@@ -1,11 +1,34 @@
 Imports System.Reflection
+Imports System.Threading
 
 ' Works Form1 as a user does. Its modal dialogs (message boxes, InputBox, file and folder dialogs)
 ' are answered from a timer, in the order the test queued the answers.
 Module Ui
     Public ReadOnly Answers As New Queue(Of Action(Of Form))
     Public Unexpected As New List(Of String)
-    Private WithEvents Clock As New Timer With {.Interval = 200}
+    Private WithEvents Clock As New System.Windows.Forms.Timer With {.Interval = 200}
+    Private ReadOnly Jobs As New Concurrent.BlockingCollection(Of Action)
+    Private ReadOnly Window As New Thread(Sub()
+                                              For Each Job In Jobs.GetConsumingEnumerable()
+                                                  Job()
+                                              Next
+                                          End Sub) With {.IsBackground = True}
+
+    ' Runs a test's body on the one thread that all the tests' windows, dialogs and timers live on.
+    Sub OnWindowThread(ByVal Body As Action)
+        Dim Failure As Exception = Nothing, Done As New ManualResetEventSlim()
+        If Not Window.IsAlive Then Window.SetApartmentState(ApartmentState.STA) : Window.Start()
+        Jobs.Add(Sub()
+                     Try
+                         Body()
+                     Catch E As Exception
+                         Failure = E
+                     End Try
+                     Done.Set()
+                 End Sub)
+        Assert.True(Done.Wait(TimeSpan.FromMinutes(3)), "the test did not end")
+        If Failure IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(Failure).Throw()
+    End Sub
 
     ' A fresh folder for a test.
     Function NewFolder() As String
@@ -26,7 +49,6 @@ Module Ui
         Application.DoEvents()
         GetType(PdfAudioExtractor.Form1).GetField("AppPath", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(Form, AppDomain.CurrentDomain.BaseDirectory)
         IO.File.Copy(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "CutMedia.dll"), IO.Path.Combine(Environ("temp"), "CutMedia.exe"), True)
-        Clock.Stop() ' a timer ticks on the thread that starts it: xunit may run each class on another
         Clock.Start()
         Return Form
     End Function
@@ -34,13 +56,18 @@ Module Ui
     Private Sub Clock_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Clock.Tick
         Dim Dialog = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(F) F.Visible AndAlso Not TypeOf F Is PdfAudioExtractor.Form1)
         If Dialog Is Nothing Then Return
+        ' A timer whose Tick throws never ticks again under Mono: what goes wrong here is noted instead.
         Clock.Stop()
-        If Answers.Count > 0 Then
-            Answers.Dequeue()(Dialog)
-        Else
-            Unexpected.Add(Dialog.Text & ": " & String.Join(" ", Dialog.Controls.Cast(Of Control).Select(Function(C) C.Text)))
-            Find(Of Button)(Dialog, Function(B) B.DialogResult = DialogResult.Cancel OrElse B.Text = "OK").PerformClick()
-        End If
+        Try
+            If Answers.Count > 0 Then
+                Answers.Dequeue()(Dialog)
+            Else
+                Unexpected.Add(Dialog.Text & ": " & String.Join(" ", Dialog.Controls.Cast(Of Control).Select(Function(C) C.Text)))
+                Find(Of Button)(Dialog, Function(B) B.DialogResult = DialogResult.Cancel OrElse B.Text = "OK").PerformClick()
+            End If
+        Catch Failure As Exception
+            Unexpected.Add(Dialog.Text & ": " & Failure.Message)
+        End Try
         Clock.Start()
     End Sub
 
@@ -109,9 +136,9 @@ Module Ui
         Form.CmdAddPdfFiles.PerformClick()
     End Sub
 
-    ' Presses 提取: the first-time notice is answered OK, and OpenFolder answers whether to open the output folder.
+    ' Presses 提取: the notice shown the first time is answered OK, and OpenFolder answers whether to open the output folder.
     Sub Extract(ByVal Form As PdfAudioExtractor.Form1, Optional ByVal OpenFolder As String = "No")
-        Answers.Enqueue(Press("OK"))
+        If Form.CmdExtract.Tag = "" Then Answers.Enqueue(Press("OK"))
         Answers.Enqueue(Press(OpenFolder))
         Form.CmdExtract.PerformClick()
     End Sub
