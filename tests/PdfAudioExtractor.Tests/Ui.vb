@@ -95,12 +95,6 @@ Module Ui
                End Sub
     End Function
 
-    ' The answers to the file dialog of 添加Pdf文件: go to Folder, then open the files named.
-    Sub PickFiles(ByVal Folder As String, ByVal ParamArray Names As String())
-        Answers.Enqueue(Type(Folder, "Open"))
-        Answers.Enqueue(Type("""" & String.Join(""" """, Names) & """", "Open"))
-    End Sub
-
     ' The answer to the folder dialog of 保存目录: walk its tree down to Folder, select it, press OK.
     Function PickFolder(ByVal Folder As String) As Action(Of Form)
         Return Sub(Dialog)
@@ -129,9 +123,11 @@ Module Ui
         Form.CmdSaveDir.PerformClick()
     End Sub
 
-    ' Adds PDF files through 添加Pdf文件 and its dialog; the message that follows is answered OK.
+    ' Adds PDF files of one folder through 添加Pdf文件: its dialog goes to the folder, then opens the files
+    ' named as "a.pdf" "b.pdf"; the message that follows is answered OK.
     Sub AddPdfs(ByVal Form As PdfAudioExtractor.Form1, ByVal ParamArray Files As String())
-        PickFiles(IO.Path.GetDirectoryName(Files(0)), Files.Select(Function(F) IO.Path.GetFileName(F)).ToArray())
+        Answers.Enqueue(Type(IO.Path.GetDirectoryName(Files(0)), "Open"))
+        Answers.Enqueue(Type("""" & String.Join(""" """, Files.Select(AddressOf IO.Path.GetFileName)) & """", "Open"))
         Answers.Enqueue(Press("OK"))
         Form.CmdAddPdfFiles.PerformClick()
     End Sub
