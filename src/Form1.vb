@@ -8,6 +8,7 @@ Public Class Form1
     Dim MergName As String
     Dim TmpPath As String
     Dim MuteAudio As String
+    Dim MergAudio As Boolean
     Declare Function MoveFile Lib "kernel32" Alias "MoveFileA" (ByVal lpExistingFileName As String, ByVal lpNewFileName As String) As Long
     Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         VLD = (Command() = "1") Or Command() = "True"
@@ -94,14 +95,14 @@ Public Class Form1
     End Sub
     Private Sub CmdSaveDir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdSaveDir.Click
         On Error Resume Next
-        PathOpen.ShowDialog()
+        If PathOpen.ShowDialog() <> DialogResult.OK Then Err.Raise(32755) 'Cancel was selected
         If Err.Number = 0 Then LSaveDir.Text = PathOpen.SelectedPath
         PathOpen.Dispose()
     End Sub
     Private Sub CmdAddPdfFiles_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdAddPdfFiles.Click
         Dim A() As String, M As Long, N As Long
         On Error Resume Next
-        FileOpen.ShowDialog()
+        If FileOpen.ShowDialog() <> DialogResult.OK Then Err.Raise(32755) 'Cancel was selected
         If Err.Number = 0 Then
             CmdAddPdfFiles.Enabled = False
             CmdExtract.Enabled = False
@@ -167,7 +168,9 @@ Public Class Form1
             imageExtractor1.RegistrationName = "demo"
             imageExtractor1.RegistrationKey = "demo"
             For M = 0 To ListBox1.Items.Count - 1
+                On Error Resume Next
                 imageExtractor1.LoadDocumentFromFile(ListBox1.Items(M))
+                If Err.Number <> 0 Then Continue For
 
 
                 I = 0
@@ -220,13 +223,16 @@ Public Class Form1
                 End If
                 Application.DoEvents()
             Next
+            imageExtractor1.Dispose()
         Else
             Dim multimediaExtractor1 As New Bytescout.PDFExtractor.MultimediaExtractor
             multimediaExtractor1.RegistrationName = "demo"
             multimediaExtractor1.RegistrationKey = "demo"
             For M = 0 To ListBox1.Items.Count - 1
                 MergList = ""
+                On Error Resume Next
                 multimediaExtractor1.LoadDocumentFromFile(ListBox1.Items(M))
+                If Err.Number <> 0 Then Continue For
                 I = 0
                 N = InStrRev(ListBox1.Items(M), IO.Path.DirectorySeparatorChar, -1, vbBinaryCompare)
                 Path = Mid(ListBox1.Items(M), N + 1)
@@ -285,7 +291,7 @@ Public Class Form1
                             Do While CheckApplicationIsRunMe("CutMedia.exe", False)
                                 On Error Resume Next
                                 Dates = Math.Round(FileLen(LSaveDir.Text + "\" + Path + Ext) / 1024 / 1024, 3)
-                                If Dates > 0 And Dates < 1 Then Dates = "0" & Dates & "mb" Else Dates = Dates & "mb"
+                                If Dates > 0 And Dates < 1 Then Dates = Dates & "mb" Else Dates = Dates & "mb"
                                 Prg.Text = "状态：音频合并中..." & Dates & "；已提取：" & I & "；" & (M + 1) & "/" & ListBox1.Items.Count
                                 Application.DoEvents()
                             Loop
@@ -294,7 +300,7 @@ Public Class Form1
                                 Do While CheckApplicationIsRunMe("CutMedia.exe", False)
                                     On Error Resume Next
                                     Dates = Math.Round(FileLen(LSaveDir.Text + "\" + Path + ".mp3") / 1024 / 1024, 3)
-                                    If Dates > 0 And Dates < 1 Then Dates = "0" & Dates & "mb" Else Dates = Dates & "mb"
+                                    If Dates > 0 And Dates < 1 Then Dates = Dates & "mb" Else Dates = Dates & "mb"
                                     Prg.Text = "状态：音频合并中..." & Dates & "；已提取：" & I & "；" & (M + 1) & "/" & ListBox1.Items.Count
                                     Application.DoEvents()
                                 Loop
@@ -344,7 +350,7 @@ Public Class Form1
                             Do While CheckApplicationIsRunMe("CutMedia.exe", False)
                                 On Error Resume Next
                                 Dates = Math.Round(FileLen(LSaveDir.Text + "\" + Path + Ext) / 1024 / 1024, 3)
-                                If Dates > 0 And Dates < 1 Then Dates = "0" & Dates & "mb" Else Dates = Dates & "mb"
+                                If Dates > 0 And Dates < 1 Then Dates = Dates & "mb" Else Dates = Dates & "mb"
                                 Prg.Text = "状态：视频合并中..." & Dates & "；已提取：" & I & "；" & (M + 1) & "/" & ListBox1.Items.Count
                                 Application.DoEvents()
                             Loop
@@ -353,7 +359,7 @@ Public Class Form1
                                 Do While CheckApplicationIsRunMe("CutMedia.exe", False)
                                     On Error Resume Next
                                     Dates = Math.Round(FileLen(LSaveDir.Text + "\" + Path + ".mp4") / 1024 / 1024, 3)
-                                    If Dates > 0 And Dates < 1 Then Dates = "0" & Dates & "mb" Else Dates = Dates & "mb"
+                                    If Dates > 0 And Dates < 1 Then Dates = Dates & "mb" Else Dates = Dates & "mb"
                                     Prg.Text = "状态：音频合并中..." & Dates & "；已提取：" & I & "；" & (M + 1) & "/" & ListBox1.Items.Count
                                     Application.DoEvents()
                                 Loop
@@ -384,6 +390,7 @@ Public Class Form1
         ChDel.Checked = False
         ChDel.Enabled = ChMerge.Checked
         SaveDir = LSaveDir.Text
+        MergAudio = OptAudio.Checked
         ChMute.Checked = False
         ChMute.Enabled = OptAudio.Checked Or OptMerge.Checked
         CmbMute.SelectedIndex = 3
@@ -421,7 +428,7 @@ ErrorExit:
         ChDel.Enabled = ChMerge.Checked
     End Sub
     Private Sub ListBox1_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ListBox1.DoubleClick
-        If OptMerge.Enabled Then
+        If OptMerge.Enabled And ListBox1.SelectedIndex >= 0 Then
             Dim files As String, Path As String, N As Long
             N = InStrRev(ListBox1.Items.Item(ListBox1.SelectedIndex), IO.Path.DirectorySeparatorChar, -1, vbBinaryCompare)
             Path = Mid(ListBox1.Items.Item(ListBox1.SelectedIndex), N + 1)
@@ -530,7 +537,7 @@ ErrorExit:
         Kill(LSaveDir.Text + "\" + MergName + Path)
         CMD = "-f concat -i """ + LSaveDir.Text + "\List.txt"" -y -q:a 0 -c copy """ + LSaveDir.Text + "\" + MergName + Path + """"
         Call ShellExecute(0, "open", "CutMedia.exe", CMD, TmpPath, 0)
-        If OptAudio.Checked Then
+        If MergAudio Then
             CMD = "-f concat -i """ + LSaveDir.Text + "\List.txt"" -y -q:a 0 """ + LSaveDir.Text + "\" + MergName + ".mp3"""
         Else
             CMD = "-f concat -i """ + LSaveDir.Text + "\List.txt"" -y -q:a 0 -acodec copy """ + LSaveDir.Text + "\" + MergName + ".mp4"""
@@ -539,8 +546,8 @@ ErrorExit:
         Do While CheckApplicationIsRunMe("CutMedia.exe", False)
             On Error Resume Next
             Dates = Math.Round(FileLen(LSaveDir.Text + "\" + MergName + Path) / 1024 / 1024, 3)
-            If Dates > 0 And Dates < 1 Then Dates = "0" & Dates & "mb" Else Dates = Dates & "mb"
-            If OptAudio.Checked Then
+            If Dates > 0 And Dates < 1 Then Dates = Dates & "mb" Else Dates = Dates & "mb"
+            If MergAudio Then
                 Prg.Text = "状态：音频合并中..." & Dates
             Else
                 Prg.Text = "状态：视频合并中..." & Dates
@@ -550,15 +557,15 @@ ErrorExit:
         If Dir(LSaveDir.Text + "\" + MergName + Path, vbNormal) = "" Then
             Call ShellExecute(0, "open", "CutMedia.exe", CMD, TmpPath, 0)
             Do While CheckApplicationIsRunMe("CutMedia.exe", False)
-                If OptAudio.Checked Then
+                If MergAudio Then
                     On Error Resume Next
                     Dates = Math.Round(FileLen(LSaveDir.Text + "\" + MergName + ".mp3") / 1024 / 1024, 3)
                 Else
                     On Error Resume Next
                     Dates = Math.Round(FileLen(LSaveDir.Text + "\" + MergName + ".mp4") / 1024 / 1024, 3)
                 End If
-                If Dates > 0 And Dates < 1 Then Dates = "0" & Dates & "mb" Else Dates = Dates & "mb"
-                If OptAudio.Checked Then
+                If Dates > 0 And Dates < 1 Then Dates = Dates & "mb" Else Dates = Dates & "mb"
+                If MergAudio Then
                     Prg.Text = "状态：音频合并中..." & Dates
                 Else
                     Prg.Text = "状态：视频合并中..." & Dates
@@ -583,7 +590,7 @@ ErrorExit:
         ChDel.Checked = False
         ChDel.Enabled = ChMerge.Checked
         CmdMerge.Enabled = True
-        If OptAudio.Checked Then ChMute.Enabled = True : CmbMute.Enabled = True
+        If MergAudio Then ChMute.Enabled = True : CmbMute.Enabled = True
     End Sub
     Private Sub CmdPlay_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CmdPlay.Click
         Dim Path As String, File As String, N As Long
@@ -627,7 +634,7 @@ ErrorExit:
 
     End Sub
     Private Sub ChManmal_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ChManmal.CheckedChanged
-        Dim Path As String = "", CMD As String, MP3 As String, MergName As String, Dealit As String, Dates As String, I As Integer, T As Integer
+        Dim Path As String = LSaveDir.Text + "\Pdf音频提取", CMD As String, MP3 As String, MergName As String, Dealit As String, Dates As String, I As Integer, T As Integer
         If ChManmal.Checked Then
             OptVedio.Enabled = False
             OptMerge.Enabled = False
@@ -696,7 +703,7 @@ ErrorExit:
                     Do While CheckApplicationIsRunMe("CutMedia.exe", False)
                         On Error Resume Next
                         MP3 = Math.Round(FileLen(LSaveDir.Text + "\" + Dealit + Dates) / 1024 / 1024, 3)
-                        If MP3 > 0 And MP3 < 1 Then MP3 = "0" + MP3 + "mb" Else MP3 = MP3 + "mb"
+                        If MP3 > 0 And MP3 < 1 Then MP3 = MP3 + "mb" Else MP3 = MP3 + "mb"
                         Prg.Text = "状态：音频合并中..." + MP3
                         Application.DoEvents()
                     Loop

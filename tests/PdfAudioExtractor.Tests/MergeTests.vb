@@ -63,6 +63,9 @@ Public Class MergeTests
             Dim Player = Recorder("xdg-open"), Explorer = Recorder("explorer.exe")
             Dim Form = OpenWith(Pdf, Save)
             Extract(Form)
+            Form.ListBox1.SelectedIndex = -1
+            DoubleClick(Form.ListBox1)
+            Assert.Equal(0, Form.ListBox2.Items.Count)
             Form.ListBox1.SelectedIndex = 0
             DoubleClick(Form.ListBox1)
             Dim Pieces = Path.Combine(Save, "clips")
