@@ -9,10 +9,10 @@ Module Media
     End Function
 
     ' A clip of Seconds: an mp3 tone (44.1 kHz stereo, as Mute.mp3), or an mp4 with video and audio.
-    Function Clip(ByVal Extension As String, ByVal Seconds As Double, Optional ByVal Tone As Integer = 440) As Byte()
+    Function Clip(ByVal Extension As String, ByVal Seconds As Double) As Byte()
         Dim File = IO.Path.Combine(NewFolder(), "clip" & Extension)
         Dim Video = If(Extension = ".mp4", "-f lavfi -i testsrc=s=64x48:r=10 -pix_fmt yuv420p", "")
-        Run("ffmpeg", "-nostdin -loglevel error -f lavfi -i sine=f=" & Tone & ":r=44100 " & Video & " -ac 2 -t " & Seconds.ToString(Globalization.CultureInfo.InvariantCulture) & " """ & File & """")
+        Run("ffmpeg", "-nostdin -loglevel error -f lavfi -i sine=f=440:r=44100 " & Video & " -ac 2 -t " & Seconds.ToString(Globalization.CultureInfo.InvariantCulture) & " """ & File & """")
         Return IO.File.ReadAllBytes(File)
     End Function
 

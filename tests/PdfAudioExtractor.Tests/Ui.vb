@@ -132,10 +132,10 @@ Module Ui
         Form.CmdAddPdfFiles.PerformClick()
     End Sub
 
-    ' Presses 提取: the notice shown the first time is answered OK, and OpenFolder answers whether to open the output folder.
-    Sub Extract(ByVal Form As PdfAudioExtractor.Form1, Optional ByVal OpenFolder As String = "No")
+    ' Presses 提取: the notice shown the first time is answered OK, and the offer to open the output folder No.
+    Sub Extract(ByVal Form As PdfAudioExtractor.Form1)
         If Form.CmdExtract.Tag = "" Then Answers.Enqueue(Press("OK"))
-        Answers.Enqueue(Press(OpenFolder))
+        Answers.Enqueue(Press("No"))
         Form.CmdExtract.PerformClick()
     End Sub
 
