@@ -118,7 +118,7 @@ Public Class Form1
                     Application.DoEvents()
                 Next
             End If
-            MsgBox("文件添加完毕！", 64, "消息")
+            MsgBox("文件添加完毕！", vbInformation, "消息")
             CmdAddPdfFiles.Enabled = True
             CmdExtract.Enabled = True
         End If
@@ -145,7 +145,7 @@ Public Class Form1
             CmdExtract.Tag = "1"
             MsgBox("如果您本机安装了流氓软件360，请临时关闭它，或者永远卸载它，或者将其对本程序的所有报告添加到白名单中，或者信任本程序的所有操作！" + vbCrLf + _
                    "友情提示：未赞助版每个Pdf文档仅提取前面10个；" + vbCrLf + _
-                   "一旦单击提取按钮，无论是否赞助版，有效期为1月！", 64, "消息")
+                   "一旦单击提取按钮，无论是否赞助版，有效期为1月！", vbInformation, "消息")
         End If
         SSTab.Enabled = False
         OptAudio.Enabled = False
@@ -209,8 +209,8 @@ Public Class Form1
                                 imageExtractor1.SaveCurrentImageToFile(FN, System.Drawing.Imaging.ImageFormat.Tiff)
                             End If
                             If Err.Number = 61 Then
-                                N = MsgBox("输出磁盘" + Microsoft.VisualBasic.Left(SubDir, 1) + "空间不足，请释放空间后重试保存！", 5 + 16, "消息")
-                                If N <> 4 Then Exit For
+                                N = MsgBox("输出磁盘" + Microsoft.VisualBasic.Left(SubDir, 1) + "空间不足，请释放空间后重试保存！", vbRetryCancel + vbCritical, "消息")
+                                If N <> vbRetry Then Exit For
                             Else
                                 Exit Do
                             End If
@@ -252,8 +252,8 @@ Public Class Form1
                                 On Error Resume Next
                                 multimediaExtractor1.SaveCurrentAudioToFile(FN)
                                 If Err.Number = 61 Then
-                                    N = MsgBox("输出磁盘" + Microsoft.VisualBasic.Left(SubDir, 1) + "空间不足，请释放空间后重试保存！", 5 + 16, "消息")
-                                    If N <> 4 Then Exit For
+                                    N = MsgBox("输出磁盘" + Microsoft.VisualBasic.Left(SubDir, 1) + "空间不足，请释放空间后重试保存！", vbRetryCancel + vbCritical, "消息")
+                                    If N <> vbRetry Then Exit For
                                 Else
                                     Exit Do
                                 End If
@@ -324,8 +324,8 @@ Public Class Form1
                                 On Error Resume Next
                                 multimediaExtractor1.SaveCurrentVideoToFile(FN)
                                 If Err.Number = 61 Then
-                                    N = MsgBox("输出磁盘" + Microsoft.VisualBasic.Left(SubDir, 1) + "空间不足，请释放空间后重试保存！", 5 + 16, "消息")
-                                    If N <> 4 Then Exit For
+                                    N = MsgBox("输出磁盘" + Microsoft.VisualBasic.Left(SubDir, 1) + "空间不足，请释放空间后重试保存！", vbRetryCancel + vbCritical, "消息")
+                                    If N <> vbRetry Then Exit For
                                 Else
                                     Exit Do
                                 End If
@@ -375,8 +375,8 @@ Public Class Form1
             multimediaExtractor1.Dispose()
             OptMerge.Enabled = True
         End If
-        N = MsgBox("处理完毕！" + vbCrLf + "要打开输出文件夹吗？", 4 + 64, "消息")
-        If N = 6 Then Call Shell("explorer.exe " + LSaveDir.Text, 1)
+        N = MsgBox("处理完毕！" + vbCrLf + "要打开输出文件夹吗？", vbYesNo + vbInformation, "消息")
+        If N = vbYes Then Call Shell("explorer.exe " + LSaveDir.Text, vbNormalFocus)
         SSTab.Enabled = True
         OptAudio.Enabled = True
         OptVedio.Enabled = True
@@ -462,12 +462,12 @@ ErrorExit:
     Private Sub CmdDel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdDel.Click
         Dim N As Integer, M As Long, OM As Long
         If (Who = 0 And ListBox1.Items.Count) Or (Who = 1 And ListBox2.Items.Count) Then
-            N = MsgBox("删除选中的？", 1 + 16 + 32, "消息")
+            N = MsgBox("删除选中的？", vbOKCancel + vbExclamation, "消息")
         Else
             Beep()
             Exit Sub
         End If
-        If N = 1 Then
+        If N = vbOK Then
             CmdDel.Enabled = False
             If Who = 0 Then
                 For M = ListBox1.Items.Count - 1 To 0 Step -1
@@ -492,7 +492,7 @@ ErrorExit:
                     Next
                 Next
             End If
-            MsgBox("删除完毕！", 64, "消息")
+            MsgBox("删除完毕！", vbInformation, "消息")
             CmdDel.Enabled = True
         End If
     End Sub
@@ -576,8 +576,8 @@ ErrorExit:
         Prg.Text = "状态：合并完毕！文件大小：" & Dates
         On Error Resume Next
         If ChDel.Checked Then System.IO.Directory.Delete(LSaveDir.Text + "\" + MergName, True)
-        N = MsgBox("合并完毕！" + vbCrLf + "要打开输出文件夹吗？", 4 + 64, "消息")
-        If N = 6 Then Call Shell("explorer.exe /select, " + LSaveDir.Text + "\" + MergName + Path, 2)
+        N = MsgBox("合并完毕！" + vbCrLf + "要打开输出文件夹吗？", vbYesNo + vbInformation, "消息")
+        If N = vbYes Then Call Shell("explorer.exe /select, " + LSaveDir.Text + "\" + MergName + Path, vbMinimizedFocus)
         SSTab.Enabled = True
         OptAudio.Enabled = True
         OptVedio.Enabled = True
@@ -666,7 +666,7 @@ ErrorExit:
                    "请打开您要提取音频的Pdf文档，然后按顺序逐一单击喇叭发声，发声完毕，列表中显示成功抓取当前发声音频之后，" + vbCrLf + _
                    "再单击下一个喇叭发声，如此依次操作直到所有喇叭单击发声完毕！" + vbCrLf + _
                    "完毕之后，取消手动提取即可！" + vbCrLf + _
-                   "友情提示：目前仅支持用Adobe Acrobat Professional 打开pdf方能手动提取成功！", 64, "消息")
+                   "友情提示：目前仅支持用Adobe Acrobat Professional 打开pdf方能手动提取成功！", vbInformation, "消息")
             CmbPdf.Enabled = False
             Timer1.Enabled = True
             Exit Sub
@@ -719,11 +719,11 @@ ErrorExit:
                 End If
             End If
         End If
-        MsgBox("手动提取音频完毕！", 64, "消息")
+        MsgBox("手动提取音频完毕！", vbInformation, "消息")
         If ChMerge.Checked Then
-            Call Shell("explorer.exe /select, " + LSaveDir.Text + "\Pdf文档中提取的音频.mp3", 1)
+            Call Shell("explorer.exe /select, " + LSaveDir.Text + "\Pdf文档中提取的音频.mp3", vbNormalFocus)
         Else
-            Call Shell("explorer.exe " + Path, 1)
+            Call Shell("explorer.exe " + Path, vbNormalFocus)
         End If
         CmbPdf.Enabled = True
         OptVedio.Enabled = True
