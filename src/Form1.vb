@@ -140,7 +140,7 @@ Public Class Form1
         ChManmal.Enabled = False
     End Sub
     Private Sub CmdExtract_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdExtract.Click
-        Dim CMD As String = "", MergList As String = "", N As Integer, I As Integer, M As Long, Path As String, SubDir As String, FN As String, Ext As String, Dates As Object
+        Dim CMD As String = "", MergList As String = "", N As Integer, I As Integer, M As Long, Path As String, SubDir As String, FN As String, Ext As String, FileSize As Object
         If CmdExtract.Tag = "" Then
             CmdExtract.Tag = "1"
             MsgBox("如果您本机安装了流氓软件360，请临时关闭它，或者永远卸载它，或者将其对本程序的所有报告添加到白名单中，或者信任本程序的所有操作！" + vbCrLf + _
@@ -275,10 +275,10 @@ Public Class Form1
                                 Do While CheckApplicationIsRunMe("CutMedia.exe", False)
                                     Application.DoEvents()
                                 Loop
-                                Dim MartI() As String = Split(MergList, vbCrLf), MC As Long = UBound(MartI)
+                                Dim MergLines() As String = Split(MergList, vbCrLf), LastLine As Long = UBound(MergLines)
                                 MergList = ""
-                                For I = 0 To MC
-                                    If Trim(MartI(I)) <> "" Then MergList = MergList + MartI(I) + vbCrLf + "file '" + MuteAudio + "'" + vbCrLf
+                                For I = 0 To LastLine
+                                    If Trim(MergLines(I)) <> "" Then MergList = MergList + MergLines(I) + vbCrLf + "file '" + MuteAudio + "'" + vbCrLf
                                 Next
                             End If
                             System.IO.File.WriteAllText(LSaveDir.Text + "\List.txt", MergList)
@@ -290,22 +290,22 @@ Public Class Form1
                             Prg.Text = "状态：音频合并中...已提取：" & I & "；" & (M + 1) & "/" & ListBox1.Items.Count
                             Do While CheckApplicationIsRunMe("CutMedia.exe", False)
                                 On Error Resume Next
-                                Dates = Math.Round(FileLen(LSaveDir.Text + "\" + Path + Ext) / 1024 / 1024, 3)
-                                If Dates > 0 And Dates < 1 Then Dates = Dates & "mb" Else Dates = Dates & "mb"
-                                Prg.Text = "状态：音频合并中..." & Dates & "；已提取：" & I & "；" & (M + 1) & "/" & ListBox1.Items.Count
+                                FileSize = Math.Round(FileLen(LSaveDir.Text + "\" + Path + Ext) / 1024 / 1024, 3)
+                                If FileSize > 0 And FileSize < 1 Then FileSize = FileSize & "mb" Else FileSize = FileSize & "mb"
+                                Prg.Text = "状态：音频合并中..." & FileSize & "；已提取：" & I & "；" & (M + 1) & "/" & ListBox1.Items.Count
                                 Application.DoEvents()
                             Loop
                             If Dir(LSaveDir.Text + "\" + Path + Ext, vbNormal) = "" Then
                                 Call ShellExecute(0, "open", "CutMedia.exe", CMD, TmpPath, 0)
                                 Do While CheckApplicationIsRunMe("CutMedia.exe", False)
                                     On Error Resume Next
-                                    Dates = Math.Round(FileLen(LSaveDir.Text + "\" + Path + ".mp3") / 1024 / 1024, 3)
-                                    If Dates > 0 And Dates < 1 Then Dates = Dates & "mb" Else Dates = Dates & "mb"
-                                    Prg.Text = "状态：音频合并中..." & Dates & "；已提取：" & I & "；" & (M + 1) & "/" & ListBox1.Items.Count
+                                    FileSize = Math.Round(FileLen(LSaveDir.Text + "\" + Path + ".mp3") / 1024 / 1024, 3)
+                                    If FileSize > 0 And FileSize < 1 Then FileSize = FileSize & "mb" Else FileSize = FileSize & "mb"
+                                    Prg.Text = "状态：音频合并中..." & FileSize & "；已提取：" & I & "；" & (M + 1) & "/" & ListBox1.Items.Count
                                     Application.DoEvents()
                                 Loop
                             End If
-                            Prg.Text = "状态：合并完毕！文件大小：" & Dates
+                            Prg.Text = "状态：合并完毕！文件大小：" & FileSize
                             On Error Resume Next
                             If ChDel.Checked Then System.IO.Directory.Delete(LSaveDir.Text + "\" + Path, True)
                         End If
@@ -349,22 +349,22 @@ Public Class Form1
                             Prg.Text = "状态：视频合并中...已提取：" & I & "；" & (M + 1) & "/" & ListBox1.Items.Count
                             Do While CheckApplicationIsRunMe("CutMedia.exe", False)
                                 On Error Resume Next
-                                Dates = Math.Round(FileLen(LSaveDir.Text + "\" + Path + Ext) / 1024 / 1024, 3)
-                                If Dates > 0 And Dates < 1 Then Dates = Dates & "mb" Else Dates = Dates & "mb"
-                                Prg.Text = "状态：视频合并中..." & Dates & "；已提取：" & I & "；" & (M + 1) & "/" & ListBox1.Items.Count
+                                FileSize = Math.Round(FileLen(LSaveDir.Text + "\" + Path + Ext) / 1024 / 1024, 3)
+                                If FileSize > 0 And FileSize < 1 Then FileSize = FileSize & "mb" Else FileSize = FileSize & "mb"
+                                Prg.Text = "状态：视频合并中..." & FileSize & "；已提取：" & I & "；" & (M + 1) & "/" & ListBox1.Items.Count
                                 Application.DoEvents()
                             Loop
                             If Dir(LSaveDir.Text + "\" + Path + Ext, vbNormal) = "" Then
                                 Call ShellExecute(0, "open", "CutMedia.exe", CMD, TmpPath, 0)
                                 Do While CheckApplicationIsRunMe("CutMedia.exe", False)
                                     On Error Resume Next
-                                    Dates = Math.Round(FileLen(LSaveDir.Text + "\" + Path + ".mp4") / 1024 / 1024, 3)
-                                    If Dates > 0 And Dates < 1 Then Dates = Dates & "mb" Else Dates = Dates & "mb"
-                                    Prg.Text = "状态：音频合并中..." & Dates & "；已提取：" & I & "；" & (M + 1) & "/" & ListBox1.Items.Count
+                                    FileSize = Math.Round(FileLen(LSaveDir.Text + "\" + Path + ".mp4") / 1024 / 1024, 3)
+                                    If FileSize > 0 And FileSize < 1 Then FileSize = FileSize & "mb" Else FileSize = FileSize & "mb"
+                                    Prg.Text = "状态：音频合并中..." & FileSize & "；已提取：" & I & "；" & (M + 1) & "/" & ListBox1.Items.Count
                                     Application.DoEvents()
                                 Loop
                             End If
-                            Prg.Text = "状态：合并完毕！文件大小：" & Dates
+                            Prg.Text = "状态：合并完毕！文件大小：" & FileSize
                             On Error Resume Next
                             If ChDel.Checked Then System.IO.Directory.Delete(LSaveDir.Text + "\" + Path, True)
                         End If
@@ -497,7 +497,7 @@ ErrorExit:
         End If
     End Sub
     Private Sub CmdMerge_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdMerge.Click
-        Dim I As Long, N As Integer, Path As String, CMD As String = "", MergList As String = "", Dates As Object
+        Dim I As Long, N As Integer, Ext As String, CMD As String = "", MergList As String = "", FileSize As Object
         If ListBox2.Items.Count = 0 Then Beep() : Exit Sub
         SSTab.Enabled = False
         OptAudio.Enabled = False
@@ -513,13 +513,13 @@ ErrorExit:
         CmdReg.Enabled = False
         ChDel.Enabled = False
         N = InStrRev(ListBox2.Items.Item(0), ".", -1, vbBinaryCompare)
-        Path = Mid(ListBox2.Items.Item(0), N)
+        Ext = Mid(ListBox2.Items.Item(0), N)
         ChMute.Enabled = False
         CmbMute.Enabled = False
         If ChMute.Checked Then
-            CMD = "-ss 0 -t " + CmbMute.Text + " -i """ + AppPath + "\Mute.mp3"" -y -q:a 0 """ + TmpPath + "\Mute" + Path + """"
+            CMD = "-ss 0 -t " + CmbMute.Text + " -i """ + AppPath + "\Mute.mp3"" -y -q:a 0 """ + TmpPath + "\Mute" + Ext + """"
             Call ShellExecute(0, "Open", "CutMedia.exe", CMD, TmpPath, 0)
-            MuteAudio = TmpPath + "\Mute" + Path
+            MuteAudio = TmpPath + "\Mute" + Ext
             Do While CheckApplicationIsRunMe("CutMedia.exe", False)
                 Application.DoEvents()
             Loop
@@ -534,8 +534,8 @@ ErrorExit:
         Next
         System.IO.File.WriteAllText(LSaveDir.Text + "\List.txt", MergList)
         On Error Resume Next
-        Kill(LSaveDir.Text + "\" + MergName + Path)
-        CMD = "-f concat -i """ + LSaveDir.Text + "\List.txt"" -y -q:a 0 -c copy """ + LSaveDir.Text + "\" + MergName + Path + """"
+        Kill(LSaveDir.Text + "\" + MergName + Ext)
+        CMD = "-f concat -i """ + LSaveDir.Text + "\List.txt"" -y -q:a 0 -c copy """ + LSaveDir.Text + "\" + MergName + Ext + """"
         Call ShellExecute(0, "open", "CutMedia.exe", CMD, TmpPath, 0)
         If MergAudio Then
             CMD = "-f concat -i """ + LSaveDir.Text + "\List.txt"" -y -q:a 0 """ + LSaveDir.Text + "\" + MergName + ".mp3"""
@@ -545,39 +545,39 @@ ErrorExit:
 
         Do While CheckApplicationIsRunMe("CutMedia.exe", False)
             On Error Resume Next
-            Dates = Math.Round(FileLen(LSaveDir.Text + "\" + MergName + Path) / 1024 / 1024, 3)
-            If Dates > 0 And Dates < 1 Then Dates = Dates & "mb" Else Dates = Dates & "mb"
+            FileSize = Math.Round(FileLen(LSaveDir.Text + "\" + MergName + Ext) / 1024 / 1024, 3)
+            If FileSize > 0 And FileSize < 1 Then FileSize = FileSize & "mb" Else FileSize = FileSize & "mb"
             If MergAudio Then
-                Prg.Text = "状态：音频合并中..." & Dates
+                Prg.Text = "状态：音频合并中..." & FileSize
             Else
-                Prg.Text = "状态：视频合并中..." & Dates
+                Prg.Text = "状态：视频合并中..." & FileSize
             End If
             Application.DoEvents()
         Loop
-        If Dir(LSaveDir.Text + "\" + MergName + Path, vbNormal) = "" Then
+        If Dir(LSaveDir.Text + "\" + MergName + Ext, vbNormal) = "" Then
             Call ShellExecute(0, "open", "CutMedia.exe", CMD, TmpPath, 0)
             Do While CheckApplicationIsRunMe("CutMedia.exe", False)
                 If MergAudio Then
                     On Error Resume Next
-                    Dates = Math.Round(FileLen(LSaveDir.Text + "\" + MergName + ".mp3") / 1024 / 1024, 3)
+                    FileSize = Math.Round(FileLen(LSaveDir.Text + "\" + MergName + ".mp3") / 1024 / 1024, 3)
                 Else
                     On Error Resume Next
-                    Dates = Math.Round(FileLen(LSaveDir.Text + "\" + MergName + ".mp4") / 1024 / 1024, 3)
+                    FileSize = Math.Round(FileLen(LSaveDir.Text + "\" + MergName + ".mp4") / 1024 / 1024, 3)
                 End If
-                If Dates > 0 And Dates < 1 Then Dates = Dates & "mb" Else Dates = Dates & "mb"
+                If FileSize > 0 And FileSize < 1 Then FileSize = FileSize & "mb" Else FileSize = FileSize & "mb"
                 If MergAudio Then
-                    Prg.Text = "状态：音频合并中..." & Dates
+                    Prg.Text = "状态：音频合并中..." & FileSize
                 Else
-                    Prg.Text = "状态：视频合并中..." & Dates
+                    Prg.Text = "状态：视频合并中..." & FileSize
                 End If
                 Application.DoEvents()
             Loop
         End If
-        Prg.Text = "状态：合并完毕！文件大小：" & Dates
+        Prg.Text = "状态：合并完毕！文件大小：" & FileSize
         On Error Resume Next
         If ChDel.Checked Then System.IO.Directory.Delete(LSaveDir.Text + "\" + MergName, True)
         N = MsgBox("合并完毕！" + vbCrLf + "要打开输出文件夹吗？", vbYesNo + vbInformation, "消息")
-        If N = vbYes Then Call Shell("explorer.exe /select, " + LSaveDir.Text + "\" + MergName + Path, vbMinimizedFocus)
+        If N = vbYes Then Call Shell("explorer.exe /select, " + LSaveDir.Text + "\" + MergName + Ext, vbMinimizedFocus)
         SSTab.Enabled = True
         OptAudio.Enabled = True
         OptVedio.Enabled = True
@@ -634,7 +634,7 @@ ErrorExit:
 
     End Sub
     Private Sub ChManmal_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ChManmal.CheckedChanged
-        Dim Path As String = LSaveDir.Text + "\Pdf音频提取", CMD As String, MP3 As String, MergName As String, Dealit As String, Dates As String, I As Integer, T As Integer
+        Dim Path As String = LSaveDir.Text + "\Pdf音频提取", CMD As String, MP3 As String, MergList As String, OutName As String, Ext As String, I As Integer, T As Integer
         If ChManmal.Checked Then
             OptVedio.Enabled = False
             OptMerge.Enabled = False
@@ -673,36 +673,36 @@ ErrorExit:
         Else
             If ManRun Then
                 If ChMerge.Checked Then
-                    MergName = ""
+                    MergList = ""
                     Path = LSaveDir.Text + "\Pdf音频提取"
-                    Dealit = "Pdf文档中提取的音频"
-                    Dates = ".mp3"
+                    OutName = "Pdf文档中提取的音频"
+                    Ext = ".mp3"
                     If ChMute.Checked Then
-                        CMD = "-ss 0 -t " + CmbMute.Text + " -i """ + AppPath + "\Mute.mp3"" -y -q:a 0 """ + TmpPath + "\Mute" + Dates + """"
+                        CMD = "-ss 0 -t " + CmbMute.Text + " -i """ + AppPath + "\Mute.mp3"" -y -q:a 0 """ + TmpPath + "\Mute" + Ext + """"
                         Call ShellExecute(0, "Open", "CutMedia.exe", CMD, TmpPath, 0)
-                        MuteAudio = TmpPath + "\Mute" + Dates
+                        MuteAudio = TmpPath + "\Mute" + Ext
                         Do While CheckApplicationIsRunMe("CutMedia.exe", False)
                             Application.DoEvents()
                         Loop
 
                         For I = 0 To ListBox2.Items.Count - 1
-                            MergName = MergName & "file '" & ListBox2.Items(I) & "'" & vbCrLf & "file '" & MuteAudio & "'" & vbCrLf
+                            MergList = MergList & "file '" & ListBox2.Items(I) & "'" & vbCrLf & "file '" & MuteAudio & "'" & vbCrLf
                         Next
                     Else
                         For T = 0 To ListBox2.Items.Count - 1
-                            MergName = MergName & "file '" & ListBox2.Items(T) & "'" & vbCrLf
+                            MergList = MergList & "file '" & ListBox2.Items(T) & "'" & vbCrLf
                         Next
                     End If
 
-                    System.IO.File.WriteAllText(LSaveDir.Text + "\List.txt", MergName)
+                    System.IO.File.WriteAllText(LSaveDir.Text + "\List.txt", MergList)
                     On Error Resume Next
-                    Kill(LSaveDir.Text + "\" + Dealit + Dates)
-                    CMD = "-f concat -i """ + LSaveDir.Text + "\List.txt"" -y -q:a 0 -acodec copy """ + LSaveDir.Text + "\" + Dealit + Dates + """"
+                    Kill(LSaveDir.Text + "\" + OutName + Ext)
+                    CMD = "-f concat -i """ + LSaveDir.Text + "\List.txt"" -y -q:a 0 -acodec copy """ + LSaveDir.Text + "\" + OutName + Ext + """"
                     Call ShellExecute(0, "open", "CutMedia.exe", CMD, TmpPath, 0)
                     Prg.Text = "状态：音频合并中..."
                     Do While CheckApplicationIsRunMe("CutMedia.exe", False)
                         On Error Resume Next
-                        MP3 = Math.Round(FileLen(LSaveDir.Text + "\" + Dealit + Dates) / 1024 / 1024, 3)
+                        MP3 = Math.Round(FileLen(LSaveDir.Text + "\" + OutName + Ext) / 1024 / 1024, 3)
                         If MP3 > 0 And MP3 < 1 Then MP3 = MP3 + "mb" Else MP3 = MP3 + "mb"
                         Prg.Text = "状态：音频合并中..." + MP3
                         Application.DoEvents()
